@@ -73,7 +73,7 @@ Public Class AATPlanner
                     WPs(j).y = Val(li(i + 1).Substring(8))
                     i += 1
                 ElseIf li(i).StartsWith("TPRadius" + j.ToString + "=") Then
-                    WPs(j).R = li(i).Substring(10)
+                    SetRadius(j, li(i).Substring(10))
                     ' TPAngle is read from the line after TPRadius. Finding the radius ends the
                     ' search for this waypoint, so its name and position must come before it.
                     WPs(j).Angle = li(i + 1).Substring(9)
@@ -82,19 +82,6 @@ Public Class AATPlanner
                 End If
                 i += 1
             Loop
-            ' Only a radius above 5000 marks an area turnpoint; exactly 5000 does not.
-            If WPs(j).R > 5000 Then
-                WPs(j).isAAT = True
-            Else
-                WPs(j).isAAT = False
-            End If
-            ' Min and max positions start at the centre until Optimal moves them.
-            With WPs(j)
-                .xmin = .x
-                .ymin = .y
-                .xmax = .x
-                .ymax = .y
-            End With
         Next
         ' RandSeed suchen
         Do Until li(i).StartsWith("RandSeed=")
@@ -127,6 +114,22 @@ Public Class AATPlanner
             sw.WriteLine(li(i))
         Next
         sw.Close()
+    End Sub
+    Public Sub SetRadius(ByVal j As Integer, ByVal n As Integer)
+        WPs(j).R = n
+        ' Only a radius above 5000 marks an area turnpoint; exactly 5000 does not.
+        If WPs(j).R > 5000 Then
+            WPs(j).isAAT = True
+        Else
+            WPs(j).isAAT = False
+        End If
+        ' Min and max positions start at the centre until Optimal moves them.
+        With WPs(j)
+            .xmin = .x
+            .ymin = .y
+            .xmax = .x
+            .ymax = .y
+        End With
     End Sub
     Public Sub SetRandSeed(ByVal n As Integer)
         RandSeed = n
