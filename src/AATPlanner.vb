@@ -110,6 +110,8 @@ Public Class AATPlanner
             Loop
         Next
         sw = New StreamWriter(DatName)
+        ' Plans keep Windows line ends, also where the program runs under Mono
+        sw.NewLine = vbCrLf
         For i = 0 To nli - 1
             sw.WriteLine(li(i))
         Next

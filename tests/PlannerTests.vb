@@ -138,6 +138,7 @@ RandSeed=1234
         f.SavePlan(Saved)
         Dim Before = File.ReadAllLines(Dat), After = File.ReadAllLines(Saved)
         Assert.Equal(Before.Length, After.Length)
+        Assert.EndsWith(vbCrLf, File.ReadAllText(Saved))
         Assert.Equal({"TPAngle2=90", "TPRadius3=12000", "RandSeed=42"}, From i In Enumerable.Range(0, Before.Length) Where Before(i) <> After(i) Select After(i))
     End Sub
 
