@@ -64,19 +64,19 @@ Public Class AATPlanner
         For j = 1 To nWP - 1
             Do
                 If li(i).StartsWith("TPName" + j.ToString + "=") Then
-                    WPs(j).Name = li(i).Substring(8)
+                    WPs(j).Name = li(i).Substring(li(i).IndexOf("=") + 1)
                     WPs(j).Index = i
                 ElseIf li(i).StartsWith("TPPosX" + j.ToString + "=") Then
-                    WPs(j).x = Val(li(i).Substring(8))
+                    WPs(j).x = Val(li(i).Substring(li(i).IndexOf("=") + 1))
                     ' The TPPosY line must directly follow TPPosX, since it is read from the next
                     ' line and skipped.
-                    WPs(j).y = Val(li(i + 1).Substring(8))
+                    WPs(j).y = Val(li(i + 1).Substring(li(i + 1).IndexOf("=") + 1))
                     i += 1
                 ElseIf li(i).StartsWith("TPRadius" + j.ToString + "=") Then
-                    SetRadius(j, li(i).Substring(10))
+                    SetRadius(j, li(i).Substring(li(i).IndexOf("=") + 1))
                     ' TPAngle is read from the line after TPRadius. Finding the radius ends the
                     ' search for this waypoint, so its name and position must come before it.
-                    WPs(j).Angle = li(i + 1).Substring(9)
+                    WPs(j).Angle = li(i + 1).Substring(li(i + 1).IndexOf("=") + 1)
                     i += 1
                     Exit Do
                 End If

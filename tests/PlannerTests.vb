@@ -76,6 +76,11 @@ RandSeed=1234
         Assert.Equal("1234", f.txtRandSeed.Text)
         Assert.Equal("AAT task", f.lblAAT.Text)
         Assert.True(f.btnCalc.Enabled AndAlso f.btnSave.Enabled)
+        ' From turnpoint 10 on the keys have two digits: turnpoints 1 to 11 lie 10 km apart
+        File.WriteAllLines(Dat, {"Count=12"}.Concat(From j In Enumerable.Range(0, 12) From l In {$"TPName{j}=P{j}", $"TPPosX{j}={j * 10000}", $"TPPosY{j}=0", $"TPRadius{j}=500", $"TPAngle{j}=360"} Select l).Concat({"[Weather]", "RandSeed=1"}))
+        f.OpenPlan(Dat)
+        Assert.Equal({"P10", "500", "360"}, {Cell(f, 9, f.colName), Cell(f, 9, f.colR), Cell(f, 9, f.colAngle)})
+        Assert.Equal("Distance: 100.0 km", f.lblDist.Text)
     End Sub
 
     <Fact>
