@@ -248,7 +248,7 @@ Public Class AATPlanner
         End If
     End Sub
     Private Function Dist_Alf(ByVal alf As Double, ByVal i As Integer, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Double
-        ' Gibt die Distanz der Strecq SP1-WP(i)-SP2 zurück
+        ' Gibt die Distanz der Strecke SP1-WP(i)-SP2 zurück
         Dim xi As Double
         Dim yi As Double
         Dim d1 As Double
